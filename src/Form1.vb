@@ -86,6 +86,7 @@ Public Class Form1
             cbVCDDrives.Enabled = False
             btInsert.Enabled = False
             btEject.Enabled = False
+            btMMode.Enabled = False
             MsgBox("No virtual drives found!")
         Else
             FillVCDList()
@@ -164,8 +165,14 @@ Public Class Form1
 
 
         ' After Clear the index is -1, so setting it to 0 raises SelectedIndexChanged, which sets
-        ' the Music Mode button for the first entry.
-        cbVCDDrives.SelectedIndex = 0
+        ' the Music Mode button for the first entry. An empty list leaves no drive to act on.
+        If cbVCDDrives.Items.Count > 0 Then
+            cbVCDDrives.SelectedIndex = 0
+        Else
+            btMMode.Enabled = False
+        End If
+        btInsert.Enabled = cbVCDDrives.Items.Count > 0
+        btEject.Enabled = btInsert.Enabled
 
     End Sub
 

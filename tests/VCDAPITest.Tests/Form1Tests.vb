@@ -59,7 +59,19 @@ Public Class Form1Tests
     Public Sub StartWithNoDrivesDisablesTheDriveControls()
         Answering(Sub() Start())
         Assert.Equal({"No virtual drives found!"}, lstMessages)
-        Assert.False(frm.cbVCDDrives.Enabled Or frm.btInsert.Enabled Or frm.btEject.Enabled)
+        Assert.False(frm.cbVCDDrives.Enabled Or frm.btInsert.Enabled Or frm.btEject.Enabled Or frm.btMMode.Enabled)
+        frm.checkShowPhysical.Checked = True
+        Assert.Empty(Entries())
+    End Sub
+
+    <Fact>
+    Public Sub StartWithPhysicalDrivesOnlyListsThemOnRequest()
+        Start("D physical")
+        Assert.Empty(Entries())
+        Assert.False(frm.btInsert.Enabled Or frm.btEject.Enabled Or frm.btMMode.Enabled)
+        frm.checkShowPhysical.Checked = True
+        Assert.Equal({"D - (Physical): (No image inserted)"}, Entries())
+        Assert.True(frm.btInsert.Enabled And frm.btEject.Enabled)
     End Sub
 
     <Fact>
