@@ -124,7 +124,7 @@ Public Class Form1
 
     Private Sub FillVCDList()
         Dim i As Integer
-        Dim bIt As Boolean
+        Dim bIsVirtual As Boolean
         Dim strVCDName As String
         Dim strVCDType As String
         Dim strKnownDrive As String
@@ -133,21 +133,21 @@ Public Class Form1
         cbVCDDrives.Items.Clear()
 
         For i = 0 To strKnownDrives.Length - 1
-            bIt = False
+            bIsVirtual = False
             If strVCDDrives.Contains(strKnownDrives(i)) Then
-                bIt = True
+                bIsVirtual = True
             End If
 
             ' Physical drives are listed only while the checkbox is ticked; virtual drives always
             ' are.
-            If (bShowPhysical Or bIt) Then
+            If (bShowPhysical Or bIsVirtual) Then
                 strVCDName = STR_EMPTY_DRIVE
                 strMountedFile = objAPI.VCDGetMountedFileFromDrive(strKnownDrives(i))
                 If strMountedFile.Length > 0 Then
                     strVCDName = objAPI.VCDGetImagePropertiesString(strMountedFile, VCD_PROPERTY_DESCRIPTION)
                 End If
 
-                If bIt Then
+                If bIsVirtual Then
                     If strVCDBurner.Contains(strKnownDrives(i)) Then
                         strVCDType = STR_DRIVETYPE_VIRTUAL_BURNER
                     Else
