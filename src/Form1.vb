@@ -95,20 +95,20 @@ Public Class Form1
 
     ''' <summary>
     ''' Replaces the entry at iIndex in place rather than rebuilding the list, so the current
-    ''' selection stays. iIndex must be the position of strDrive's entry.
+    ''' selection stays. iIndex must be the position of cDrive's entry.
     ''' </summary>
-    Private Sub ChangeListEntry(ByVal iIndex As Integer, ByVal strDrive As Char)
+    Private Sub ChangeListEntry(ByVal iIndex As Integer, ByVal cDrive As Char)
         Dim strVCDName As String = STR_EMPTY_DRIVE
         Dim strVCDType As String
-        Dim strMountedFile As String = objAPI.VCDGetMountedFileFromDrive(strDrive)
+        Dim strMountedFile As String = objAPI.VCDGetMountedFileFromDrive(cDrive)
         If strMountedFile.Length > 0 Then
             strVCDName = objAPI.VCDGetImagePropertiesString(strMountedFile, VCD_PROPERTY_DESCRIPTION)
         End If
 
-        If strVCDDrives.Contains(strDrive) Then
+        If strVCDDrives.Contains(cDrive) Then
             ' A drive counts as a burner only if it is also listed among the virtual drive
             ' letters.
-            If strVCDBurner.Contains(strDrive) Then
+            If strVCDBurner.Contains(cDrive) Then
                 strVCDType = STR_DRIVETYPE_VIRTUAL_BURNER
             Else
                 strVCDType = STR_DRIVETYPE_VIRTUAL_DRIVE
@@ -119,7 +119,7 @@ Public Class Form1
 
         ' Keep this format identical to FillVCDList; the handlers read the drive letter from its
         ' first character.
-        cbVCDDrives.Items.Item(iIndex) = strDrive + " - " + strVCDType + ": (" + strVCDName + ")"
+        cbVCDDrives.Items.Item(iIndex) = cDrive + " - " + strVCDType + ": (" + strVCDName + ")"
     End Sub
 
     Private Sub FillVCDList()
