@@ -22,7 +22,7 @@ Public Class Form1
     End Sub
 
     Private Sub btInsert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btInsert.Click
-        Dim strVCDName, strSelectedImage As String
+        Dim strSelectedImage As String
         Dim iSelectedIndex As Integer
         Dim strTargetVCDDrive As String
         Dim iRes As Integer
@@ -127,7 +127,6 @@ Public Class Form1
         Dim bIsVirtual As Boolean
         Dim strVCDName As String
         Dim strVCDType As String
-        Dim strKnownDrive As String
         Dim strMountedFile As String
 
         cbVCDDrives.Items.Clear()
@@ -199,12 +198,10 @@ Public Class Form1
 
     Private Sub cbVCDDrives_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVCDDrives.SelectedIndexChanged
         Dim strTargetVCDDrive As String
-        Dim iSelectedIndex As Integer
         Dim bEnableMM As Boolean
 
         bEnableMM = False
 
-        iSelectedIndex = cbVCDDrives.SelectedIndex
         strTargetVCDDrive = cbVCDDrives.SelectedItem.ToString
 
         ' Music Mode is enabled only for virtual burner letters.
