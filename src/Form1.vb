@@ -29,7 +29,6 @@ Public Class Form1
         Dim strVCDImagesPath As String
 
         strVCDImagesPath = objAPI.VCDGetVCDPath(VCD_PATHID_NEWIMAGES)
-        OpenFileDialog1.InitialDirectory = objAPI.VCDGetVCDPath(VCD_PATHID_NEWIMAGES)
         OpenFileDialog1.Filter = "Virtual CDs|*.vc4;*.vc6;*.vc8;*.vc10|ISO Images|*.iso|All files|*.*"
         OpenFileDialog1.InitialDirectory = strVCDImagesPath
 
